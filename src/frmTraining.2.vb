@@ -89,10 +89,10 @@ Partial Public Class frmTraining
         FolderBrowserDialog1.ShowNewFolderButton = False
 
         If FolderBrowserDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-            strArray = Split(FolderBrowserDialog1.SelectedPath, "\")
+            strArray = Split(FolderBrowserDialog1.SelectedPath, IO.Path.DirectorySeparatorChar)
 
-            ' Split on "\" makes the last element the selected folder's own name. A drive root
-            ' such as C:\ ends in an empty element and is rejected.
+            ' Split on the directory separator makes the last element the selected folder's own
+            ' name. A drive root such as C:\ ends in an empty element and is rejected.
             If strArray(UBound(strArray)) <> "ODOTcadd" Then
                 strMsg = "You selected the following folder: " & vbCrLf
                 strMsg = strMsg & FolderBrowserDialog1.SelectedPath & " " & vbCrLf

@@ -111,7 +111,7 @@ Partial Public Class frmTraining
             rte.WriteLine("    %lock NORVERIO_PROJECT")
             rte.WriteLine("    %lock NORVERIO_TEMP")
             rte.WriteLine("")
-            rte.WriteLine("    MS_PLT_ENGINE_CMDLINE_ARGS = -wc" & txtLocation.Text & "\CADDStdsTraining\workspace\NORVERIOCaddStdsTraining.cfg -wsODOTcadd=1")
+            rte.WriteLine("    MS_PLT_ENGINE_CMDLINE_ARGS = -wc" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg -wsODOTcadd=1")
             rte.WriteLine("    %lock MS_PLT_ENGINE_CMDLINE_ARGS")
             rte.WriteLine("")
             ' The user folder is pointed at the workspace copy made above, so trainees work

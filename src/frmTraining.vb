@@ -5,6 +5,17 @@ Imports Microsoft.Win32
 Partial Public Class frmTraining
     Inherits System.Windows.Forms.Form
 
+    ' The products that Form1_Load finds installed, and the icon (strPath*), workspace (strWSPath*)
+    ' and program (strProgramPath*) paths read for them from the registry.
+    Friend binMicroStationSS3, binMicroStationSS4, binMicroStationSS10 As Boolean
+    Friend binGEOPAKSS2, binGEOPAKSS3, binGEOPAKSS4, binGEOPAKSS10 As Boolean
+    Friend binPowerGEOPAKSS2, binPowerGEOPAKSS3, binPowerGEOPAKSS4, binPowerGEOPAKSS10 As Boolean
+    Friend strPathMS3, strPathMS4, strPathMS10, strPathPG2, strPathPG3, strPathPG4, strPathPG10 As String
+    Friend strWSPathMS3, strWSPathMS4, strWSPathMS10, strWSPathPG2, strWSPathPG3, strWSPathPG4, strWSPathPG10 As String
+    Friend strProgramPathMS3, strProgramPathMS4, strProgramPathMS10 As String
+    Friend strProgramPathPG2, strProgramPathPG3, strProgramPathPG4, strProgramPathPG10 As String
+    Friend strProgramPathGK2, strProgramPathGK3, strProgramPathGK4, strProgramPathGK10 As String
+
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim arrSubKeys As Object()
         Dim arrSubKeyss As Object()
@@ -225,7 +236,7 @@ cont:
         If My.Computer.FileSystem.FileExists(strPathMS10) Then
             strMsLocalCFG = strProgramPathMS10 & "config\mslocal.cfg"
             strMsLocalCFG = Replace(strMsLocalCFG, "\", "/")
-            binMicroStationSS4 = True
+            binMicroStationSS10 = True
             If My.Computer.FileSystem.FileExists(strProgramPathGK2 & "bin\geopak.exe") Then
                 binGEOPAKSS2 = True
             End If
