@@ -24,12 +24,12 @@ Public Class frmGA
 
     Private Sub cmbYes_Click(sender As Object, e As EventArgs) Handles cmbYes.Click
         tempValue = "6"
-        Me.Dispose()
+        Me.Close()
     End Sub
 
     Private Sub cmbNo_Click(sender As Object, e As EventArgs) Handles cmbNo.Click
         tempValue = "7"
-        Me.Dispose()
+        Me.Close()
     End Sub
 
     ''' <summary>

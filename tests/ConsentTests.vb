@@ -12,9 +12,10 @@ Public Class ConsentTests
     Public Sub Start_AsksConsentOnce_AndYesReportsTheStart()
         Settings.GAConsent = ""
 
-        Start("OK", "OK", "Yes")
+        Dim f = Start("OK", "OK", "Yes")
         Start()
 
+        Assert.True(f.Enabled)
         Assert.Equal("6", Settings.GAConsent)
         Assert.Equal(1, Shown.Where(Function(s) s.StartsWith("frmGA:")).Count())
         Assert.Equal(4, collector.Hits.Count)

@@ -15,6 +15,7 @@ Public MustInherit Class Harness
     Private WithEvents tmr As New Timer With {.Interval = 50}
     Private ReadOnly forms As New List(Of Form)
     Private answered As Form
+    Private waited As Integer
 
     Shared Sub New()
         ' Mono keeps the registry in this folder: the tests never touch the machine's.
@@ -24,7 +25,7 @@ Public MustInherit Class Harness
     Protected Sub New()
         Directory.CreateDirectory(ODOTcadd)
         Environment.CurrentDirectory = Root
-        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE", False)
+        ClearRegistry()
         Settings.strODOTcadd = ODOTcadd & "\"
         Settings.GAConsent = "7"
         Settings.GAClientID = ""
@@ -48,8 +49,18 @@ Public MustInherit Class Harness
 
     Private Sub tmr_Tick(sender As Object, e As EventArgs) Handles tmr.Tick
         Dim open = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso f.Visible).ToList()
-        ' A dialog just answered may stay on screen until its loop ends: it is not answered twice.
-        If open.Count = 0 OrElse open.Contains(answered) Then
+        ' A dialog just answered may stay on screen until its loop ends: it is not answered twice,
+        ' but one that stays for seconds is closed and said to be stuck.
+        If open.Contains(answered) Then
+            waited += 1
+            If waited = 100 Then
+                Shown.Add("stuck: " & answered.Name)
+                answered.Close()
+            End If
+            Return
+        End If
+        waited = 0
+        If open.Count = 0 Then
             Return
         End If
         Dim dialog = open.Last()
@@ -58,7 +69,6 @@ Public MustInherit Class Harness
         Shown.Add(If(text Is Nothing, dialog.Name & ":" & String.Join("|", dialog.Controls.Cast(Of Control).Select(Function(c) c.Text)),
                      CStr(text.GetValue(dialog))))
         Dim answer = If(answers.Count = 0, "Close", answers.Dequeue())
-        Console.WriteLine("DIALOG " & Shown.Last() & " -> " & answer)
         If answer = "Close" Then
             dialog.Close()
         Else
@@ -86,6 +96,10 @@ Public MustInherit Class Harness
         button.PerformClick()
     End Sub
 
+    Protected Shared Sub ClearRegistry()
+        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE", False)
+    End Sub
+
     ''' <summary>Registers a product as its installer does, with its icon file in place.</summary>
     Protected Function AddProduct(displayName As String) As String
         Dim folder = Path.Combine(Root, "Programs", displayName)
@@ -97,7 +111,7 @@ Public MustInherit Class Harness
             key.SetValue("WorkspacePath", folder & "\WorkSpace\")
             key.SetValue("ProgramPath", folder & "\")
         End Using
-        Return folder & "\Bentley.ico"
+        Return folder
     End Function
 
     ''' <summary>Registers GEOPAK of a SELECTseries with its geopak.exe in place.</summary>
@@ -135,6 +149,7 @@ Public MustInherit Class Harness
     Protected Sub Install(f As frmTraining, course As String, ParamArray buttons() As String)
         f.txtLocation.Text = Location
         f.cmbClass.SelectedItem = course
+        Assert.Equal(course, f.cmbClass.Text)
         Answer(If(buttons.Length = 0, {"OK"}, buttons))
         f.btnInstall.PerformClick()
     End Sub
@@ -142,6 +157,18 @@ Public MustInherit Class Harness
     ''' <summary>The lines of a file the install wrote, under the installation folder.</summary>
     Protected Function Lines(ParamArray parts() As String) As String()
         Return File.ReadAllLines(Path.Combine({Location}.Concat(parts).ToArray()))
+    End Function
+
+    ''' <summary>Asserts the target (the program's icon, as the registry gives it) and arguments of a shortcut.</summary>
+    Protected Sub AssertShortcut(program As String, arguments As String, ParamArray parts() As String)
+        Dim fields = Lines(parts)
+        Assert.Equal("TargetPath=" & program & "\Bentley.ico", fields(0))
+        Assert.Equal("Arguments=" & arguments, fields(3))
+    End Sub
+
+    Protected Function Installed(ParamArray parts() As String) As Boolean
+        Dim target = Path.Combine({Location}.Concat(parts).ToArray())
+        Return File.Exists(target) OrElse Directory.Exists(target)
     End Function
 
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
