@@ -59,6 +59,7 @@ Public MustInherit Class Harness
             End If
             Return
         End If
+        answered = Nothing
         waited = 0
         If open.Count = 0 Then
             Return
