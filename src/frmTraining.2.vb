@@ -21,6 +21,7 @@ Partial Public Class frmTraining
         'NORVERIO CADD Standards Training
         'OpenRoads Training
         If binGEOPAKSS4 Or _
+            binGEOPAKSS10 Or _
             binPowerGEOPAKSS4 Or _
             binPowerGEOPAKSS10 Then
             If My.Computer.FileSystem.DirectoryExists(My.Settings.strODOTcadd & "Standards\NORVERIO\Training\CADDStdsTraining") Then
@@ -266,14 +267,14 @@ Partial Public Class frmTraining
             wShell.WorkingDirectory = strProgramPathPG4
             wShell.Description = "NORVERIO OpenRoads Survey Training"
             ' The cfg path follows -wc with no space between them.
-            wShell.Arguments = "-wc" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg -wsODOTcadd=1"
+            wShell.Arguments = "-wc""" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg"" -wsODOTcadd=1"
             wShell.save
         ElseIf binPowerGEOPAKSS10 Then
             wShell = wS.CreateShortcut(txtLocation.Text & "\OpenRoadsSurvey\NORVERIO OpenRoads Survey Training PowerGEOPAK SS10.lnk")
             wShell.targetpath = strPathPG10
             wShell.WorkingDirectory = strProgramPathPG10
             wShell.Description = "NORVERIO OpenRoads Survey Training"
-            wShell.Arguments = "-wc" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg -wsODOTcadd=1"
+            wShell.Arguments = "-wc""" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg"" -wsODOTcadd=1"
             wShell.save
         ElseIf binGEOPAKSS4 Then
             ' The copied Start Menu shortcut has the same name as the one built below. If a
@@ -287,21 +288,21 @@ Partial Public Class frmTraining
                 wShell.targetpath = strPathMS4
                 wShell.WorkingDirectory = strProgramPathMS4
                 wShell.Description = "NORVERIO OpenRoads Survey Training"
-                wShell.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg -wsODOTcadd=1"
+                wShell.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc""" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg"" -wsODOTcadd=1"
                 wShell.save()
             ElseIf binMicroStationSS3 Then
                 wShell = wS.CreateShortcut(txtLocation.Text & "\OpenRoadsSurvey\NORVERIO OpenRoads Survey Training GEOPAK SS4.lnk")
                 wShell.targetpath = strPathMS3
                 wShell.WorkingDirectory = strProgramPathMS3
                 wShell.Description = "NORVERIO OpenRoads Survey Training"
-                wShell.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg -wsODOTcadd=1"
+                wShell.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc""" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg"" -wsODOTcadd=1"
                 wShell.save()
             ElseIf binMicroStationSS10 Then
                 wShell = wS.CreateShortcut(txtLocation.Text & "\OpenRoadsSurvey\NORVERIO OpenRoads Survey Training GEOPAK SS4.lnk")
                 wShell.targetpath = strPathMS10
                 wShell.WorkingDirectory = strProgramPathMS10
                 wShell.Description = "NORVERIO OpenRoads Survey Training"
-                wShell.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg -wsODOTcadd=1"
+                wShell.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc""" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg"" -wsODOTcadd=1"
                 wShell.save()
             End If
         ElseIf binGEOPAKSS10 Then
@@ -313,21 +314,21 @@ Partial Public Class frmTraining
                 wShell.targetpath = strPathMS4
                 wShell.WorkingDirectory = strProgramPathMS4
                 wShell.Description = "NORVERIO OpenRoads Survey Training"
-                wShell.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg -wsODOTcadd=1"
+                wShell.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg"" -wsODOTcadd=1"
                 wShell.save()
             ElseIf binMicroStationSS3 Then
                 wShell = wS.CreateShortcut(txtLocation.Text & "\OpenRoadsSurvey\NORVERIO OpenRoads Survey Training GEOPAK SS10.lnk")
                 wShell.targetpath = strPathMS3
                 wShell.WorkingDirectory = strProgramPathMS3
                 wShell.Description = "NORVERIO OpenRoads Survey Training"
-                wShell.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg -wsODOTcadd=1"
+                wShell.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg"" -wsODOTcadd=1"
                 wShell.save()
             ElseIf binMicroStationSS10 Then
                 wShell = wS.CreateShortcut(txtLocation.Text & "\OpenRoadsSurvey\NORVERIO OpenRoads Survey Training GEOPAK SS10.lnk")
                 wShell.targetpath = strPathMS10
                 wShell.WorkingDirectory = strProgramPathMS10
                 wShell.Description = "NORVERIO OpenRoads Survey Training"
-                wShell.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg -wsODOTcadd=1"
+                wShell.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" & txtLocation.Text & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg"" -wsODOTcadd=1"
                 wShell.save()
             End If
         End If

@@ -164,14 +164,14 @@ Partial Public Class frmTraining
             shortcutPG.Description = "NORVERIO OpenRoads Civil Design Training"
             ' -wc names the cfg file written above, and -wsODOTcadd=1 sets the ODOTcadd variable
             ' at startup.
-            shortcutPG.Arguments = "-wc" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg -wsODOTcadd=1"
+            shortcutPG.Arguments = "-wc""" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg"" -wsODOTcadd=1"
             shortcutPG.save()
         ElseIf binPowerGEOPAKSS10 = True Then
             shortcutPG = WshShell.CreateShortcut(txtLocation.Text & "\OpenRoadsDesign\NORVERIO OpenRoads Civil Design PowerGEOPAK SS10.lnk")
             shortcutPG.targetpath = strPathPG10
             shortcutPG.WorkingDirectory = strProgramPathPG10
             shortcutPG.Description = "NORVERIO OpenRoads Civil Design Training"
-            shortcutPG.Arguments = "-wc" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg -wsODOTcadd=1"
+            shortcutPG.Arguments = "-wc""" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg"" -wsODOTcadd=1"
             shortcutPG.save()
         ElseIf binGEOPAKSS4 = True Then
 
@@ -192,14 +192,14 @@ Partial Public Class frmTraining
                 shortcutPG.WorkingDirectory = strProgramPathMS4
                 shortcutPG.Description = "NORVERIO OpenRoads Civil Design Training"
                 ' Load_GEOPAK_SS4 is set on the command line before the cfg file is read.
-                shortcutPG.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg -wsODOTcadd=1"
+                shortcutPG.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc""" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg"" -wsODOTcadd=1"
                 shortcutPG.save()
             ElseIf binMicroStationSS3 = True Then
                 shortcutPG = WshShell.CreateShortcut(txtLocation.Text & "\OpenRoadsDesign\NORVERIO OpenRoads Civil Design GEOPAK SS4.lnk")
                 shortcutPG.targetpath = strPathMS3
                 shortcutPG.WorkingDirectory = strProgramPathMS3
                 shortcutPG.Description = "NORVERIO OpenRoads Civil Design Training"
-                shortcutPG.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg -wsODOTcadd=1"
+                shortcutPG.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc""" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg"" -wsODOTcadd=1"
                 shortcutPG.save()
 
             ElseIf binMicroStationSS10 = True Then
@@ -207,7 +207,7 @@ Partial Public Class frmTraining
                 shortcutPG.targetpath = strPathMS10
                 shortcutPG.WorkingDirectory = strProgramPathMS10
                 shortcutPG.Description = "NORVERIO OpenRoads Civil Design Training"
-                shortcutPG.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg -wsODOTcadd=1"
+                shortcutPG.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc""" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg"" -wsODOTcadd=1"
                 shortcutPG.save()
             End If
 
@@ -223,14 +223,14 @@ Partial Public Class frmTraining
                 shortcutPG.targetpath = strPathMS4
                 shortcutPG.WorkingDirectory = strProgramPathMS4
                 shortcutPG.Description = "NORVERIO OpenRoads Civil Design Training"
-                shortcutPG.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg -wsODOTcadd=1"
+                shortcutPG.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg"" -wsODOTcadd=1"
                 shortcutPG.save()
             ElseIf binMicroStationSS3 = True Then
                 shortcutPG = WshShell.CreateShortcut(txtLocation.Text & "\OpenRoadsDesign\NORVERIO OpenRoads Civil Design GEOPAK SS10.lnk")
                 shortcutPG.targetpath = strPathMS3
                 shortcutPG.WorkingDirectory = strProgramPathMS3
                 shortcutPG.Description = "NORVERIO OpenRoads Civil Design Training"
-                shortcutPG.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg -wsODOTcadd=1"
+                shortcutPG.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg"" -wsODOTcadd=1"
                 shortcutPG.save()
 
             ElseIf binMicroStationSS10 = True Then
@@ -238,7 +238,7 @@ Partial Public Class frmTraining
                 shortcutPG.targetpath = strPathMS10
                 shortcutPG.WorkingDirectory = strProgramPathMS10
                 shortcutPG.Description = "NORVERIO OpenRoads Civil Design Training"
-                shortcutPG.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg -wsODOTcadd=1"
+                shortcutPG.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" & txtLocation.Text & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg"" -wsODOTcadd=1"
                 shortcutPG.save()
             End If
         End If

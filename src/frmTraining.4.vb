@@ -111,7 +111,7 @@ Partial Public Class frmTraining
             rte.WriteLine("    %lock NORVERIO_PROJECT")
             rte.WriteLine("    %lock NORVERIO_TEMP")
             rte.WriteLine("")
-            rte.WriteLine("    MS_PLT_ENGINE_CMDLINE_ARGS = -wc" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg -wsODOTcadd=1")
+            rte.WriteLine("    MS_PLT_ENGINE_CMDLINE_ARGS = -wc""" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg"" -wsODOTcadd=1")
             rte.WriteLine("    %lock MS_PLT_ENGINE_CMDLINE_ARGS")
             rte.WriteLine("")
             ' The user folder is pointed at the workspace copy made above, so trainees work
@@ -150,14 +150,14 @@ Partial Public Class frmTraining
             oShellLink.targetpath = strPathPG4
             oShellLink.WorkingDirectory = strProgramPathPG4
             oShellLink.Description = "ODOTcadd Standards Training"
-            oShellLink.Arguments = "-wc" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg -wsODOTcadd=1"
+            oShellLink.Arguments = "-wc""" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg"" -wsODOTcadd=1"
             oShellLink.save()
         ElseIf binPowerGEOPAKSS10 Then
             oShellLink = WshShell.CreateShortcut(txtLocation.Text & "\CADDStdsTraining\ODOTcadd PowerGEOPAK SS10.lnk")
             oShellLink.targetpath = strPathPG10
             oShellLink.WorkingDirectory = strProgramPathPG10
             oShellLink.Description = "ODOTcadd Standards Training"
-            oShellLink.Arguments = "-wc" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg -wsODOTcadd=1"
+            oShellLink.Arguments = "-wc""" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg"" -wsODOTcadd=1"
             oShellLink.save()
         ElseIf binGEOPAKSS4 Then
 
@@ -177,21 +177,21 @@ Partial Public Class frmTraining
                 oShellLink.WorkingDirectory = strProgramPathMS4
                 oShellLink.Description = "ODOTcadd Standards Training"
                 ' -wsLoad_GEOPAK_SS4=1 comes before the -wc config file and the ODOTcadd switch.
-                oShellLink.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg -wsODOTcadd=1"
+                oShellLink.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc""" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg"" -wsODOTcadd=1"
                 oShellLink.save()
             ElseIf binMicroStationSS3 = True Then
                 oShellLink = WshShell.CreateShortcut(txtLocation.Text & "\CADDStdsTraining\ODOTcadd GEOPAK SS4.lnk")
                 oShellLink.targetpath = strPathMS3
                 oShellLink.WorkingDirectory = strProgramPathMS3
                 oShellLink.Description = "ODOTcadd Standards Training"
-                oShellLink.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg -wsODOTcadd=1"
+                oShellLink.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc""" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg"" -wsODOTcadd=1"
                 oShellLink.save()
             ElseIf binMicroStationSS10 = True Then
                 oShellLink = WshShell.CreateShortcut(txtLocation.Text & "\CADDStdsTraining\ODOTcadd GEOPAK SS4.lnk")
                 oShellLink.targetpath = strPathMS10
                 oShellLink.WorkingDirectory = strProgramPathMS10
                 oShellLink.Description = "ODOTcadd Standards Training"
-                oShellLink.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg -wsODOTcadd=1"
+                oShellLink.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc""" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg"" -wsODOTcadd=1"
                 oShellLink.save()
             End If
         ElseIf binGEOPAKSS10 Then
@@ -206,21 +206,21 @@ Partial Public Class frmTraining
                 oShellLink.targetpath = strPathMS4
                 oShellLink.WorkingDirectory = strProgramPathMS4
                 oShellLink.Description = "ODOTcadd Standards Training"
-                oShellLink.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg -wsODOTcadd=1"
+                oShellLink.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg"" -wsODOTcadd=1"
                 oShellLink.save()
             ElseIf binMicroStationSS3 = True Then
                 oShellLink = WshShell.CreateShortcut(txtLocation.Text & "\CADDStdsTraining\ODOTcadd GEOPAK SS10.lnk")
                 oShellLink.targetpath = strPathMS3
                 oShellLink.WorkingDirectory = strProgramPathMS3
                 oShellLink.Description = "ODOTcadd Standards Training"
-                oShellLink.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg -wsODOTcadd=1"
+                oShellLink.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg"" -wsODOTcadd=1"
                 oShellLink.save()
             ElseIf binMicroStationSS10 = True Then
                 oShellLink = WshShell.CreateShortcut(txtLocation.Text & "\CADDStdsTraining\ODOTcadd GEOPAK SS10.lnk")
                 oShellLink.targetpath = strPathMS10
                 oShellLink.WorkingDirectory = strProgramPathMS10
                 oShellLink.Description = "ODOTcadd Standards Training"
-                oShellLink.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg -wsODOTcadd=1"
+                oShellLink.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" & txtLocation.Text & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg"" -wsODOTcadd=1"
                 oShellLink.save()
             End If
         End If

@@ -191,9 +191,9 @@ Partial Public Class frmTraining
             Link.targetpath = strPathPG2
             Link.WorkingDirectory = strProgramPathPG2
             Link.Description = "NORVERIO GEOPAK Road 1 Training"
-            ' -wc is followed directly by the path of the workspace cfg written above.
+            ' -wc is followed directly by the quoted path of the workspace cfg written above.
             ' -wsODOTcadd=1 switches on the %if defined(ODOTcadd) block in that file.
-            Link.Arguments = "-wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+            Link.Arguments = "-wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
             Link.save()
         End If
         'Loads GEOPAK SS3 if Power GEOPAK SS3 is installed
@@ -202,7 +202,7 @@ Partial Public Class frmTraining
             Link.targetpath = strPathPG3
             Link.WorkingDirectory = strProgramPathPG3
             Link.Description = "NORVERIO GEOPAK Road 1 Training"
-            Link.Arguments = "-wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+            Link.Arguments = "-wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
             Link.save()
         End If
         'Loads GEOPAK SS4 if Power GEOPAK SS4 is installed
@@ -211,7 +211,7 @@ Partial Public Class frmTraining
             Link.targetpath = strPathPG4
             Link.WorkingDirectory = strProgramPathPG4
             Link.Description = "NORVERIO GEOPAK Road 1 Training"
-            Link.Arguments = "-wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+            Link.Arguments = "-wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
             Link.save()
         End If
         'Loads GEOPAK SS10 if Power GEOPAK SS10 is installed
@@ -220,7 +220,7 @@ Partial Public Class frmTraining
             Link.targetpath = strPathPG10
             Link.WorkingDirectory = strProgramPathPG10
             Link.Description = "NORVERIO GEOPAK Road 1 Training"
-            Link.Arguments = "-wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+            Link.Arguments = "-wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
             Link.save()
         End If
         'If Power GEOPAK is installed skip the Microstation GEOPAK training shortcuts
@@ -243,7 +243,7 @@ Partial Public Class frmTraining
                     Link.targetpath = strPathMS3
                     Link.WorkingDirectory = strProgramPathMS3
                     Link.Description = "NORVERIO GEOPAK Road 1 Training"
-                    Link.Arguments = "-wsLoad_GEOPAK_SS2=1 -wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+                    Link.Arguments = "-wsLoad_GEOPAK_SS2=1 -wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
                     Link.save()
                 End If
                 If binGEOPAKSS3 = True Then
@@ -255,7 +255,7 @@ Partial Public Class frmTraining
                     Link.targetpath = strPathMS3
                     Link.WorkingDirectory = strProgramPathMS3
                     Link.Description = "NORVERIO GEOPAK Road 1 Training"
-                    Link.Arguments = "-wsLoad_GEOPAK_SS3=1 -wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+                    Link.Arguments = "-wsLoad_GEOPAK_SS3=1 -wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
                     Link.save()
                 End If
                 If binGEOPAKSS4 = True Then
@@ -267,7 +267,7 @@ Partial Public Class frmTraining
                     Link.targetpath = strPathMS3
                     Link.WorkingDirectory = strProgramPathMS3
                     Link.Description = "NORVERIO GEOPAK Road 1 Training"
-                    Link.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+                    Link.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
                     Link.save()
                 End If
                 If binGEOPAKSS10 = True Then
@@ -279,7 +279,7 @@ Partial Public Class frmTraining
                     Link.targetpath = strPathMS3
                     Link.WorkingDirectory = strProgramPathMS3
                     Link.Description = "NORVERIO GEOPAK Road 1 Training"
-                    Link.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+                    Link.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
                     Link.save()
                 End If
             ElseIf binMicroStationSS4 = True Then
@@ -294,7 +294,7 @@ Partial Public Class frmTraining
                     Link.targetpath = strPathMS4
                     Link.WorkingDirectory = strProgramPathMS4
                     Link.Description = "NORVERIO GEOPAK Road 1 Training"
-                    Link.Arguments = "-wsLoad_GEOPAK_SS2=1 -wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+                    Link.Arguments = "-wsLoad_GEOPAK_SS2=1 -wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
                     Link.save()
                 End If
                 If binGEOPAKSS3 = True Then
@@ -306,7 +306,7 @@ Partial Public Class frmTraining
                     Link.targetpath = strPathMS4
                     Link.WorkingDirectory = strProgramPathMS4
                     Link.Description = "NORVERIO GEOPAK Road 1 Training"
-                    Link.Arguments = "-wsLoad_GEOPAK_SS3=1 -wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+                    Link.Arguments = "-wsLoad_GEOPAK_SS3=1 -wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
                     Link.save()
                 End If
                 If binGEOPAKSS4 = True Then
@@ -318,7 +318,7 @@ Partial Public Class frmTraining
                     Link.targetpath = strPathMS4
                     Link.WorkingDirectory = strProgramPathMS4
                     Link.Description = "NORVERIO GEOPAK Road 1 Training"
-                    Link.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+                    Link.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
                     Link.save()
                 End If
                 If binGEOPAKSS10 = True Then
@@ -330,7 +330,7 @@ Partial Public Class frmTraining
                     Link.targetpath = strPathMS4
                     Link.WorkingDirectory = strProgramPathMS4
                     Link.Description = "NORVERIO GEOPAK Road 1 Training"
-                    Link.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+                    Link.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
                     Link.save()
                 End If
             ElseIf binMicroStationSS10 = True Then
@@ -345,7 +345,7 @@ Partial Public Class frmTraining
                     Link.targetpath = strPathMS10
                     Link.WorkingDirectory = strProgramPathMS10
                     Link.Description = "NORVERIO GEOPAK Road 1 Training"
-                    Link.Arguments = "-wsLoad_GEOPAK_SS2=1 -wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+                    Link.Arguments = "-wsLoad_GEOPAK_SS2=1 -wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
                     Link.save()
                 End If
                 If binGEOPAKSS3 = True Then
@@ -357,7 +357,7 @@ Partial Public Class frmTraining
                     Link.targetpath = strPathMS10
                     Link.WorkingDirectory = strProgramPathMS10
                     Link.Description = "NORVERIO GEOPAK Road 1 Training"
-                    Link.Arguments = "-wsLoad_GEOPAK_SS3=1 -wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+                    Link.Arguments = "-wsLoad_GEOPAK_SS3=1 -wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
                     Link.save()
                 End If
                 If binGEOPAKSS4 = True Then
@@ -369,7 +369,7 @@ Partial Public Class frmTraining
                     Link.targetpath = strPathMS10
                     Link.WorkingDirectory = strProgramPathMS10
                     Link.Description = "NORVERIO GEOPAK Road 1 Training"
-                    Link.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+                    Link.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
                     Link.save()
                 End If
                 If binGEOPAKSS10 = True Then
@@ -381,7 +381,7 @@ Partial Public Class frmTraining
                     Link.targetpath = strPathMS10
                     Link.WorkingDirectory = strProgramPathMS10
                     Link.Description = "NORVERIO GEOPAK Road 1 Training"
-                    Link.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1"
+                    Link.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" & txtLocation.Text & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1"
                     Link.save()
                 End If
             End If

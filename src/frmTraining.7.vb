@@ -165,7 +165,7 @@ Partial Public Class frmTraining
             shortcut2.targetpath = strPathPG2
             shortcut2.WorkingDirectory = strProgramPathPG2
             shortcut2.Description = "NORVERIO GEOPAK Road 2 Training"
-            shortcut2.Arguments = "-wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+            shortcut2.Arguments = "-wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
             shortcut2.save()
         End If
         If binPowerGEOPAKSS3 = True Then
@@ -173,7 +173,7 @@ Partial Public Class frmTraining
             shortcut3.targetpath = strPathPG3
             shortcut3.WorkingDirectory = strProgramPathPG3
             shortcut3.Description = "NORVERIO GEOPAK Road 2 Training"
-            shortcut3.Arguments = "-wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+            shortcut3.Arguments = "-wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
             shortcut3.save()
         End If
         If binPowerGEOPAKSS4 = True Then
@@ -181,7 +181,7 @@ Partial Public Class frmTraining
             shortcut4.targetpath = strPathPG4
             shortcut4.WorkingDirectory = strProgramPathPG4
             shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
-            shortcut4.Arguments = "-wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+            shortcut4.Arguments = "-wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
             shortcut4.save()
         End If
         If binPowerGEOPAKSS10 = True Then
@@ -189,7 +189,7 @@ Partial Public Class frmTraining
             shortcut4.targetpath = strPathPG10
             shortcut4.WorkingDirectory = strProgramPathPG10
             shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
-            shortcut4.Arguments = "-wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+            shortcut4.Arguments = "-wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
             shortcut4.save()
         End If
 
@@ -213,7 +213,7 @@ Partial Public Class frmTraining
                 ' The host executable is the MS3 build for every GEOPAK version in this branch.
                 ' Only the Load_GEOPAK_SSn switch differs, and it selects which GEOPAK version
                 ' loads.
-                shortcut2.Arguments = "-wsLoad_GEOPAK_SS2=1 -wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+                shortcut2.Arguments = "-wsLoad_GEOPAK_SS2=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
                 shortcut2.save()
             End If
             If binGEOPAKSS3 = True Then
@@ -224,7 +224,7 @@ Partial Public Class frmTraining
                 shortcut3.targetpath = strPathMS3
                 shortcut3.WorkingDirectory = strProgramPathMS3
                 shortcut3.Description = "NORVERIO GEOPAK Road 2 Training"
-                shortcut3.Arguments = "-wsLoad_GEOPAK_SS3=1 -wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+                shortcut3.Arguments = "-wsLoad_GEOPAK_SS3=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
                 shortcut3.save()
             End If
             If binGEOPAKSS4 = True Then
@@ -235,7 +235,7 @@ Partial Public Class frmTraining
                 shortcut4.targetpath = strPathMS3
                 shortcut4.WorkingDirectory = strProgramPathMS3
                 shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
-                shortcut4.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+                shortcut4.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
                 shortcut4.save()
             End If
             If binGEOPAKSS10 = True Then
@@ -246,7 +246,7 @@ Partial Public Class frmTraining
                 shortcut4.targetpath = strPathMS3
                 shortcut4.WorkingDirectory = strProgramPathMS3
                 shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
-                shortcut4.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+                shortcut4.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
                 shortcut4.save()
             End If
         ElseIf binMicroStationSS4 = True Then
@@ -258,7 +258,7 @@ Partial Public Class frmTraining
                 shortcut2.targetpath = strPathMS4
                 shortcut2.WorkingDirectory = strProgramPathMS4
                 shortcut2.Description = "NORVERIO GEOPAK Road 2 Training"
-                shortcut2.Arguments = "-wsLoad_GEOPAK_SS2=1 -wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+                shortcut2.Arguments = "-wsLoad_GEOPAK_SS2=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
                 shortcut2.save()
             End If
             If binGEOPAKSS3 = True Then
@@ -269,7 +269,7 @@ Partial Public Class frmTraining
                 shortcut3.targetpath = strPathMS4
                 shortcut3.WorkingDirectory = strProgramPathMS4
                 shortcut3.Description = "NORVERIO GEOPAK Road 2 Training"
-                shortcut3.Arguments = "-wsLoad_GEOPAK_SS3=1 -wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+                shortcut3.Arguments = "-wsLoad_GEOPAK_SS3=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
                 shortcut3.save()
             End If
             If binGEOPAKSS4 = True Then
@@ -280,7 +280,7 @@ Partial Public Class frmTraining
                 shortcut4.targetpath = strPathMS4
                 shortcut4.WorkingDirectory = strProgramPathMS4
                 shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
-                shortcut4.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+                shortcut4.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
                 shortcut4.save()
             End If
             If binGEOPAKSS10 = True Then
@@ -291,7 +291,7 @@ Partial Public Class frmTraining
                 shortcut4.targetpath = strPathMS4
                 shortcut4.WorkingDirectory = strProgramPathMS4
                 shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
-                shortcut4.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+                shortcut4.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
                 shortcut4.save()
             End If
         ElseIf binMicroStationSS10 = True Then
@@ -303,7 +303,7 @@ Partial Public Class frmTraining
                 shortcut2.targetpath = strPathMS10
                 shortcut2.WorkingDirectory = strProgramPathMS10
                 shortcut2.Description = "NORVERIO GEOPAK Road 2 Training"
-                shortcut2.Arguments = "-wsLoad_GEOPAK_SS2=1 -wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+                shortcut2.Arguments = "-wsLoad_GEOPAK_SS2=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
                 shortcut2.save()
             End If
             If binGEOPAKSS3 = True Then
@@ -314,7 +314,7 @@ Partial Public Class frmTraining
                 shortcut3.targetpath = strPathMS10
                 shortcut3.WorkingDirectory = strProgramPathMS10
                 shortcut3.Description = "NORVERIO GEOPAK Road 2 Training"
-                shortcut3.Arguments = "-wsLoad_GEOPAK_SS3=1 -wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+                shortcut3.Arguments = "-wsLoad_GEOPAK_SS3=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
                 shortcut3.save()
             End If
             If binGEOPAKSS4 = True Then
@@ -325,7 +325,7 @@ Partial Public Class frmTraining
                 shortcut4.targetpath = strPathMS10
                 shortcut4.WorkingDirectory = strProgramPathMS10
                 shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
-                shortcut4.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+                shortcut4.Arguments = "-wsLoad_GEOPAK_SS4=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
                 shortcut4.save()
             End If
             If binGEOPAKSS10 = True Then
@@ -336,7 +336,7 @@ Partial Public Class frmTraining
                 shortcut4.targetpath = strPathMS10
                 shortcut4.WorkingDirectory = strProgramPathMS10
                 shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
-                shortcut4.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1"
+                shortcut4.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
                 shortcut4.save()
             End If
         End If

@@ -281,7 +281,7 @@ cont:
         Call classList()
         strMsg = "Running the application will close MicroStation. Select OK to continue"
         msg = MsgBox(strMsg, MsgBoxStyle.OkCancel)
-        ' OK ends the programs. Cancel closes the form instead.
+        ' OK ends the programs. Cancel closes the form, and the load stops there.
         If msg = MsgBoxResult.Ok Then
             ' Wait is True, so each taskkill finishes before the next line runs. A program that is
             ' not running only makes taskkill return an error code, not an exception.
@@ -290,6 +290,7 @@ cont:
             Shell("Taskkill /im powergeopak.exe", AppWinStyle.MinimizedFocus, True)
         Else
             Me.Close()
+            Exit Sub
         End If
 
         Dim di As DirectoryInfo

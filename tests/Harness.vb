@@ -7,7 +7,8 @@ Imports Microsoft.Win32
 Public MustInherit Class Harness
     Implements IDisposable
 
-    Protected ReadOnly Root As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+    ' A space in every path, as in a user profile with a two-word name.
+    Protected ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "CADD " & Path.GetRandomFileName())
     Protected ReadOnly ODOTcadd As String = Path.Combine(Root, "ODOTcadd")
     Protected ReadOnly Location As String = Path.Combine(Root, "NORVERIO_Training")
     Protected ReadOnly Shown As New List(Of String)

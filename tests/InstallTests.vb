@@ -26,8 +26,19 @@ Public Class InstallTests
         Assert.Contains("NORVERIO_STD = " & ODOTcadd & "/Standards/ #NORVERIO Standards folder path.", cfg)
         Assert.Contains("NORVERIO_USER = " & Location & "/OpenRoadsSurvey/workspace/ODOTcadd_User/ #User data folder.", cfg)
         Assert.Contains("%include " & pg4 & "/config/mslocal.cfg", cfg)
-        AssertShortcut(pg4, "-wc" & Location & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg -wsODOTcadd=1",
+        AssertShortcut(pg4, "-wc""" & Location & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg"" -wsODOTcadd=1",
                        "OpenRoadsSurvey", "NORVERIO OpenRoads Survey Training PowerGEOPAK SS4.lnk")
+    End Sub
+
+    <Fact>
+    Public Sub OpenRoadsSurvey_ForGEOPAKSS10OnMicroStationSS10()
+        Dim ms10 = AddProduct("MicroStation V8i (SELECTseries 10)")
+        AddGEOPAK(10)
+        Install(Start(), "OpenRoads Survey")
+
+        AssertCopied("OpenRoadsSurvey")
+        AssertShortcut(ms10, "-wsLoad_GEOPAK_SS10=1 -wc""" & Location & "\OpenRoadsSurvey\workspace\NORVERIO_OpenRoadsSurvey.cfg"" -wsODOTcadd=1",
+                       "OpenRoadsSurvey", "NORVERIO OpenRoads Survey Training GEOPAK SS10.lnk")
     End Sub
 
     <Fact>
@@ -42,7 +53,7 @@ Public Class InstallTests
         Dim cfg = Lines("OpenRoadsDesign", "workspace", "NORVERIO_OpenRoadsDesign.cfg")
         Assert.Contains("NORVERIO_PROJECT = " & Location & "/OpenRoadsDesign/ProjectPCF/ #NORVERIO (*.pcf) folder path.", cfg)
         Assert.Contains("%include " & ms3 & "/config/mslocal.cfg", cfg)
-        AssertShortcut(ms3, "-wsLoad_GEOPAK_SS4=1 -wc" & Location & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg -wsODOTcadd=1",
+        AssertShortcut(ms3, "-wsLoad_GEOPAK_SS4=1 -wc""" & Location & "\OpenRoadsDesign\workspace\NORVERIO_OpenRoadsDesign.cfg"" -wsODOTcadd=1",
                        "OpenRoadsDesign", "NORVERIO OpenRoads Civil Design GEOPAK SS4.lnk")
     End Sub
 
@@ -55,11 +66,11 @@ Public Class InstallTests
         Assert.False(Installed("CADDStdsTraining", "ProjectData", "Survey", "NORVERIOEmpty.txt"))
         Dim cfg = Lines("CADDStdsTraining", "workspace", "ODOTcaddStdsTraining.cfg")
         Assert.Contains("    NORVERIO_TEMP = " & Location & "/CADDStdsTraining/temp/ #NORVERIO Temp folder for temp resources", cfg)
-        Assert.Contains("    MS_PLT_ENGINE_CMDLINE_ARGS = -wc" & Location & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg -wsODOTcadd=1", cfg)
+        Assert.Contains("    MS_PLT_ENGINE_CMDLINE_ARGS = -wc""" & Location & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg"" -wsODOTcadd=1", cfg)
         Assert.Contains("    %include " & pg10 & "/config/mslocal.cfg", cfg)
         Assert.Contains("_USTN_PROJECTDATA = " & Location & "/CADDStdsTraining/ProjectData/GRE/00000_GRE-72-13.67/Design/",
                         Lines("CADDStdsTraining", "ProjectPCF", "GRE_00000_GRE-72-13.67.pcf"))
-        AssertShortcut(pg10, "-wc" & Location & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg -wsODOTcadd=1",
+        AssertShortcut(pg10, "-wc""" & Location & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg"" -wsODOTcadd=1",
                        "CADDStdsTraining", "ODOTcadd PowerGEOPAK SS10.lnk")
     End Sub
 
@@ -99,7 +110,7 @@ Public Class InstallTests
                         Lines("GEOPAK_Road1", "workspace", "GEOPAK_Road1.cfg"))
         Assert.Contains("_USTN_PROJECTDATA = " & Location & "/GEOPAK_Road1/ProjectData/12345/Design/",
                         Lines("GEOPAK_Road1", "ProjectPCF", "GEOPAK_Road1.pcf"))
-        AssertShortcut(ms4, "-wsLoad_GEOPAK_SS4=1 -wc" & Location & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg -wsODOTcadd=1",
+        AssertShortcut(ms4, "-wsLoad_GEOPAK_SS4=1 -wc""" & Location & "\GEOPAK_Road1\workspace\GEOPAK_Road1.cfg"" -wsODOTcadd=1",
                        "GEOPAK_Road1", "ODOTcadd GEOPAK SS4.lnk")
     End Sub
 
@@ -112,7 +123,7 @@ Public Class InstallTests
         Assert.Contains("    %include " & pg2 & "/config/mslocal.cfg", Lines("GEOPAK_Road2", "workspace", "GEOPAK_Road2.cfg"))
         Assert.Contains("NORVERIO_PROJECTROOT = " & Location & "/GEOPAK_Road2/ProjectData/12345/",
                         Lines("GEOPAK_Road2", "ProjectPCF", "GEOPAK_Road2.pcf"))
-        AssertShortcut(pg2, "-wc" & Location & "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg -wsODOTcadd=1",
+        AssertShortcut(pg2, "-wc""" & Location & "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1",
                        "GEOPAK_Road2", "Power GEOPAK SS2.lnk")
     End Sub
 
@@ -122,7 +133,7 @@ Public Class InstallTests
         AddProduct("Power GEOPAK V8i (SELECTseries 3)")
         AddGEOPAK(4)
         Dim f = Start()
-        ' Only GEOPAK SS4 lists the two classes; without it the installs must refuse.
+        ' Of these products only GEOPAK SS4 lists the two classes; without it the installs must refuse.
         f.binGEOPAKSS4 = False
 
         For Each course In {"OpenRoads Survey", "OpenRoads Design"}
@@ -171,7 +182,7 @@ Public Class InstallTests
             Dim programs = found.Select(Function(ss) AddProduct("MicroStation V8i (SELECTseries " & ss & ")")).ToList()
             Install(Start(), "ODOTcadd Standards Training", "OK", "OK")
 
-            AssertShortcut(programs(0), "-wsLoad_GEOPAK_SS4=1 -wc" & Location & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg -wsODOTcadd=1",
+            AssertShortcut(programs(0), "-wsLoad_GEOPAK_SS4=1 -wc""" & Location & "\CADDStdsTraining\workspace\ODOTcaddStdsTraining.cfg"" -wsODOTcadd=1",
                            "CADDStdsTraining", "ODOTcadd GEOPAK SS4.lnk")
         Next
     End Sub

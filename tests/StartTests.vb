@@ -37,7 +37,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub Start_CancelOnTheClosePrompt_ClosesTheWindow()
-        Dim f = Start("Cancel", "OK")
+        Dim f = Start("Cancel")
 
         Assert.False(f.Visible)
     End Sub
