@@ -18,8 +18,8 @@ Partial Public Class frmTraining
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim arrSubKeys As Object()
-        Dim arrSubKeyss As Object()
-        Dim csterVersion As String
+        Dim arrGEOPAKSubKeys As Object()
+        Dim strVersion As String
         Dim arrSubKey As Object
 
         Dim hive As String
@@ -33,10 +33,8 @@ Partial Public Class frmTraining
         If My.Computer.FileSystem.DirectoryExists(My.Settings.strODOTcadd) Then
             txtODOTcadd.Text = My.Settings.strODOTcadd
         Else
-            Dim binResult As Boolean
-            binResult = getODOTcadd()
-            If binResult = False Then
-                binResult = getODOTcadd()
+            If getODOTcadd() = False Then
+                getODOTcadd()
             End If
 
         End If
@@ -63,13 +61,13 @@ Partial Public Class frmTraining
         If Not IsNothing(arrSubKeys) Then
             For Each arrSubKey In arrSubKeys
                 ' Errors are ignored inside the loop so one unreadable subkey does not stop the
-                ' scan. csterVersion is not cleared between subkeys.
+                ' scan. strVersion is not cleared between subkeys.
                 On Error Resume Next
                 objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
-                                       "DisplayProductName", csterVersion)
+                                       "DisplayProductName", strVersion)
                 ' Only these exact display names are recognised. For each one, the icon, workspace
                 ' and program paths go into form-level fields read further down.
-                If csterVersion = "MicroStation V8i (SELECTseries 3)" Then
+                If strVersion = "MicroStation V8i (SELECTseries 3)" Then
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                         "DisplayIcon", strPathMS3)
 
@@ -78,7 +76,7 @@ Partial Public Class frmTraining
 
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                         "ProgramPath", strProgramPathMS3)
-                ElseIf csterVersion = "MicroStation V8i (SELECTseries 4)" Then
+                ElseIf strVersion = "MicroStation V8i (SELECTseries 4)" Then
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                         "DisplayIcon", strPathMS4)
 
@@ -87,7 +85,7 @@ Partial Public Class frmTraining
 
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                         "ProgramPath", strProgramPathMS4)
-                ElseIf csterVersion = "MicroStation V8i (SELECTseries 10)" Then
+                ElseIf strVersion = "MicroStation V8i (SELECTseries 10)" Then
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                         "DisplayIcon", strPathMS10)
 
@@ -96,7 +94,7 @@ Partial Public Class frmTraining
 
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                         "ProgramPath", strProgramPathMS10)
-                ElseIf csterVersion = "Power GEOPAK V8i (SELECTseries 2)" Then
+                ElseIf strVersion = "Power GEOPAK V8i (SELECTseries 2)" Then
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                         "DisplayIcon", strPathPG2)
 
@@ -105,7 +103,7 @@ Partial Public Class frmTraining
 
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                         "ProgramPath", strProgramPathPG2)
-                ElseIf csterVersion = "Power GEOPAK V8i (SELECTseries 3)" Then
+                ElseIf strVersion = "Power GEOPAK V8i (SELECTseries 3)" Then
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                         "DisplayIcon", strPathPG3)
 
@@ -114,7 +112,7 @@ Partial Public Class frmTraining
 
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                         "ProgramPath", strProgramPathPG3)
-                ElseIf csterVersion = "Power GEOPAK V8i (SELECTseries 4)" Then
+                ElseIf strVersion = "Power GEOPAK V8i (SELECTseries 4)" Then
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                         "DisplayIcon", strPathPG4)
 
@@ -123,7 +121,7 @@ Partial Public Class frmTraining
 
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                         "ProgramPath", strProgramPathPG4)
-                ElseIf csterVersion = "Power GEOPAK V8i (SELECTseries 10)" Then
+                ElseIf strVersion = "Power GEOPAK V8i (SELECTseries 10)" Then
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                         "DisplayIcon", strPathPG10)
 
@@ -149,29 +147,29 @@ Partial Public Class frmTraining
         ' to cont, skipping the whole scan.
         keypath = "SOFTWARE\Wow6432Node\Bentley\GEOPAK"
         On Error GoTo cont
-        objRegistry.EnumKey(HKEY_LOCAL_MACHINE, keypath, arrSubKeyss)
+        objRegistry.EnumKey(HKEY_LOCAL_MACHINE, keypath, arrGEOPAKSubKeys)
         On Error GoTo 0
         ' GoTo -1 clears the pending error state so the later On Error Resume Next starts clean.
         On Error GoTo -1
-        If Not IsNothing(arrSubKeyss) Then
-            For Each arrSubKey In arrSubKeyss
+        If Not IsNothing(arrGEOPAKSubKeys) Then
+            For Each arrSubKey In arrGEOPAKSubKeys
                 'For this key need to know "PathName"
                 On Error Resume Next
                 objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
-                    "PathName", csterVersion)
+                    "PathName", strVersion)
 
                 ' Each pattern includes the closing parenthesis. So "(SELECTseries 1)" matches
                 ' none of them, and "(SELECTseries 2)" cannot match "(SELECTseries 20)".
-                If csterVersion Like "*(SELECTseries 2)*" Then
+                If strVersion Like "*(SELECTseries 2)*" Then
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                                                "PathName", strProgramPathGK2)
-                ElseIf csterVersion Like "*(SELECTseries 3)*" Then
+                ElseIf strVersion Like "*(SELECTseries 3)*" Then
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                                                                "PathName", strProgramPathGK3)
-                ElseIf csterVersion Like "*(SELECTseries 4)*" Then
+                ElseIf strVersion Like "*(SELECTseries 4)*" Then
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                         "PathName", strProgramPathGK4)
-                ElseIf csterVersion Like "*(SELECTseries 10)*" Then
+                ElseIf strVersion Like "*(SELECTseries 10)*" Then
                     objRegistry.GetStringValue(HKEY_LOCAL_MACHINE, keypath & "\" & arrSubKey, _
                         "PathName", strProgramPathGK10)
                 End If
