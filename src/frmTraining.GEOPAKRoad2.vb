@@ -8,7 +8,7 @@ Partial Public Class frmTraining
     ''' </summary>
     Private Sub installGEOPAKRoad2Training()
 
-        Dim ReturnValue As Object
+        Dim WshShell As Object
 
         'Check for previous installations
         If (My.Computer.FileSystem.DirectoryExists(txtLocation.Text + "\GEOPAK_Road2") = True) Then
@@ -78,7 +78,7 @@ Partial Public Class frmTraining
             sw.WriteLine("")
             sw.WriteLine("    NORVERIO_ROOT = " + szodotcadd + " #NORVERIO data Root.")
             sw.WriteLine("    NORVERIO_STD = " + szodotcadd + "Standards/ #NORVERIO Standards folder path.")
-            sw.WriteLine("    NORVERIO_LOCAL = " + szodotcadd + "Local/" + Chr(9) + "#NORVERIO per site custom (in-house use)")
+            sw.WriteLine("    NORVERIO_LOCAL = " + szodotcadd + "Local/" + vbTab + "#NORVERIO per site custom (in-house use)")
             sw.WriteLine("    NORVERIO_USER = " + strsite + "/GEOPAK_Road2/workspace/ODOTcadd_User/ #User data folder.")
             sw.WriteLine("    NORVERIO_PROJECT = " + strsite + "/GEOPAK_Road2/ProjectPCF/ #NORVERIO (*.pcf) folder path.")
             sw.WriteLine("    NORVERIO_TEMP = " + strsite + "/GEOPAK_Road2/temp/ #NORVERIO Temp folder for temp resources")
@@ -135,9 +135,9 @@ Partial Public Class frmTraining
             sw.WriteLine("#----------------------------------------------------------------------")
             sw.WriteLine("")
             sw.WriteLine("MS_DEF = $(_USTN_PROJECTDATA) #Project Location Start")
-            ' $(_DGNDIR) is written literally and resolved when the pcf is read, not here. Chr(9)
+            ' $(_DGNDIR) is written literally and resolved when the pcf is read, not here. vbTab
             ' only puts tabs before the trailing comment.
-            sw.WriteLine("MS_BACKUP = $(_DGNDIR)" + Chr(9) + Chr(9) + "#Backup to same location as dgn")
+            sw.WriteLine("MS_BACKUP = $(_DGNDIR)" + vbTab + vbTab + "#Backup to same location as dgn")
             sw.WriteLine("MS_SEEDFILES = $(_USTN_PROJECTDATA)Standards/seed/   # Search Directory for Project Specific Seed files.")
             sw.WriteLine("MS_DESIGNSEED = 12345_Seed2d.dgn   # Default Seed File.")
             sw.WriteLine("MS_GEOCOORDINATE_USERLIBRARIES = $(_USTN_PROJECTDATA)Survey/GCS/12345_Custom.dty")
@@ -157,11 +157,11 @@ Partial Public Class frmTraining
 
         ' The shell object is late bound, so CreateShortcut and the property names are resolved at
         ' run time. A shortcut is written to disk only when save() is called.
-        ReturnValue = CreateObject("WScript.Shell")
+        WshShell = CreateObject("WScript.Shell")
 
         'Create Power shortcuts
         If binPowerGEOPAKSS2 = True Then
-            Dim shortcut2 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\Power GEOPAK SS2.lnk")
+            Dim shortcut2 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\Power GEOPAK SS2.lnk")
             shortcut2.targetpath = strPathPG2
             shortcut2.WorkingDirectory = strProgramPathPG2
             shortcut2.Description = "NORVERIO GEOPAK Road 2 Training"
@@ -169,7 +169,7 @@ Partial Public Class frmTraining
             shortcut2.save()
         End If
         If binPowerGEOPAKSS3 = True Then
-            Dim shortcut3 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\Power GEOPAK SS3.lnk")
+            Dim shortcut3 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\Power GEOPAK SS3.lnk")
             shortcut3.targetpath = strPathPG3
             shortcut3.WorkingDirectory = strProgramPathPG3
             shortcut3.Description = "NORVERIO GEOPAK Road 2 Training"
@@ -177,7 +177,7 @@ Partial Public Class frmTraining
             shortcut3.save()
         End If
         If binPowerGEOPAKSS4 = True Then
-            Dim shortcut4 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\Power GEOPAK SS4.lnk")
+            Dim shortcut4 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\Power GEOPAK SS4.lnk")
             shortcut4.targetpath = strPathPG4
             shortcut4.WorkingDirectory = strProgramPathPG4
             shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
@@ -185,12 +185,12 @@ Partial Public Class frmTraining
             shortcut4.save()
         End If
         If binPowerGEOPAKSS10 = True Then
-            Dim shortcut4 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\Power GEOPAK SS10.lnk")
-            shortcut4.targetpath = strPathPG10
-            shortcut4.WorkingDirectory = strProgramPathPG10
-            shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
-            shortcut4.Arguments = "-wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
-            shortcut4.save()
+            Dim shortcut10 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\Power GEOPAK SS10.lnk")
+            shortcut10.targetpath = strPathPG10
+            shortcut10.WorkingDirectory = strProgramPathPG10
+            shortcut10.Description = "NORVERIO GEOPAK Road 2 Training"
+            shortcut10.Arguments = "-wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
+            shortcut10.save()
         End If
 
         'Create GEOPAK SE shortcuts
@@ -206,7 +206,7 @@ Partial Public Class frmTraining
                 If My.Computer.FileSystem.FileExists("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 2)\Bentley GEOPAK Civil Engineering Suite.lnk") Then
                     My.Computer.FileSystem.CopyFile("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 2)\Bentley GEOPAK Civil Engineering Suite.lnk", txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS2.lnk")
                 End If
-                Dim shortcut2 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS2.lnk")
+                Dim shortcut2 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS2.lnk")
                 shortcut2.targetpath = strPathMS3
                 shortcut2.WorkingDirectory = strProgramPathMS3
                 shortcut2.Description = "NORVERIO GEOPAK Road 2 Training"
@@ -220,7 +220,7 @@ Partial Public Class frmTraining
                 If My.Computer.FileSystem.FileExists("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 3)\Bentley GEOPAK Civil Engineering Suite.lnk") Then
                     My.Computer.FileSystem.CopyFile("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 3)\Bentley GEOPAK Civil Engineering Suite.lnk", txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS3.lnk")
                 End If
-                Dim shortcut3 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS3.lnk")
+                Dim shortcut3 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS3.lnk")
                 shortcut3.targetpath = strPathMS3
                 shortcut3.WorkingDirectory = strProgramPathMS3
                 shortcut3.Description = "NORVERIO GEOPAK Road 2 Training"
@@ -231,7 +231,7 @@ Partial Public Class frmTraining
                 If My.Computer.FileSystem.FileExists("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 4)\Bentley GEOPAK Civil Engineering Suite.lnk") Then
                     My.Computer.FileSystem.CopyFile("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 4)\Bentley GEOPAK Civil Engineering Suite.lnk", txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS4.lnk")
                 End If
-                Dim shortcut4 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS4.lnk")
+                Dim shortcut4 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS4.lnk")
                 shortcut4.targetpath = strPathMS3
                 shortcut4.WorkingDirectory = strProgramPathMS3
                 shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
@@ -242,19 +242,19 @@ Partial Public Class frmTraining
                 If My.Computer.FileSystem.FileExists("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 10)\Bentley GEOPAK Civil Engineering Suite.lnk") Then
                     My.Computer.FileSystem.CopyFile("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 10)\Bentley GEOPAK Civil Engineering Suite.lnk", txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS10.lnk")
                 End If
-                Dim shortcut4 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS10.lnk")
-                shortcut4.targetpath = strPathMS3
-                shortcut4.WorkingDirectory = strProgramPathMS3
-                shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
-                shortcut4.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
-                shortcut4.save()
+                Dim shortcut10 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS10.lnk")
+                shortcut10.targetpath = strPathMS3
+                shortcut10.WorkingDirectory = strProgramPathMS3
+                shortcut10.Description = "NORVERIO GEOPAK Road 2 Training"
+                shortcut10.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
+                shortcut10.save()
             End If
         ElseIf binMicroStationSS4 = True Then
             If binGEOPAKSS2 = True Then
                 If My.Computer.FileSystem.FileExists("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 2)\Bentley GEOPAK Civil Engineering Suite.lnk") Then
                     My.Computer.FileSystem.CopyFile("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 2)\Bentley GEOPAK Civil Engineering Suite.lnk", txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS2.lnk")
                 End If
-                Dim shortcut2 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS2.lnk")
+                Dim shortcut2 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS2.lnk")
                 shortcut2.targetpath = strPathMS4
                 shortcut2.WorkingDirectory = strProgramPathMS4
                 shortcut2.Description = "NORVERIO GEOPAK Road 2 Training"
@@ -265,7 +265,7 @@ Partial Public Class frmTraining
                 If My.Computer.FileSystem.FileExists("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 3)\Bentley GEOPAK Civil Engineering Suite.lnk") Then
                     My.Computer.FileSystem.CopyFile("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 3)\Bentley GEOPAK Civil Engineering Suite.lnk", txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS3.lnk")
                 End If
-                Dim shortcut3 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS3.lnk")
+                Dim shortcut3 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS3.lnk")
                 shortcut3.targetpath = strPathMS4
                 shortcut3.WorkingDirectory = strProgramPathMS4
                 shortcut3.Description = "NORVERIO GEOPAK Road 2 Training"
@@ -276,7 +276,7 @@ Partial Public Class frmTraining
                 If My.Computer.FileSystem.FileExists("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 4)\Bentley GEOPAK Civil Engineering Suite.lnk") Then
                     My.Computer.FileSystem.CopyFile("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 4)\Bentley GEOPAK Civil Engineering Suite.lnk", txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS4.lnk")
                 End If
-                Dim shortcut4 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS4.lnk")
+                Dim shortcut4 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS4.lnk")
                 shortcut4.targetpath = strPathMS4
                 shortcut4.WorkingDirectory = strProgramPathMS4
                 shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
@@ -287,19 +287,19 @@ Partial Public Class frmTraining
                 If My.Computer.FileSystem.FileExists("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 10)\Bentley GEOPAK Civil Engineering Suite.lnk") Then
                     My.Computer.FileSystem.CopyFile("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 10)\Bentley GEOPAK Civil Engineering Suite.lnk", txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS10.lnk")
                 End If
-                Dim shortcut4 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS10.lnk")
-                shortcut4.targetpath = strPathMS4
-                shortcut4.WorkingDirectory = strProgramPathMS4
-                shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
-                shortcut4.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
-                shortcut4.save()
+                Dim shortcut10 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS10.lnk")
+                shortcut10.targetpath = strPathMS4
+                shortcut10.WorkingDirectory = strProgramPathMS4
+                shortcut10.Description = "NORVERIO GEOPAK Road 2 Training"
+                shortcut10.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
+                shortcut10.save()
             End If
         ElseIf binMicroStationSS10 = True Then
             If binGEOPAKSS2 = True Then
                 If My.Computer.FileSystem.FileExists("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 2)\Bentley GEOPAK Civil Engineering Suite.lnk") Then
                     My.Computer.FileSystem.CopyFile("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 2)\Bentley GEOPAK Civil Engineering Suite.lnk", txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS2.lnk")
                 End If
-                Dim shortcut2 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS2.lnk")
+                Dim shortcut2 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS2.lnk")
                 shortcut2.targetpath = strPathMS10
                 shortcut2.WorkingDirectory = strProgramPathMS10
                 shortcut2.Description = "NORVERIO GEOPAK Road 2 Training"
@@ -310,7 +310,7 @@ Partial Public Class frmTraining
                 If My.Computer.FileSystem.FileExists("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 3)\Bentley GEOPAK Civil Engineering Suite.lnk") Then
                     My.Computer.FileSystem.CopyFile("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 3)\Bentley GEOPAK Civil Engineering Suite.lnk", txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS3.lnk")
                 End If
-                Dim shortcut3 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS3.lnk")
+                Dim shortcut3 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS3.lnk")
                 shortcut3.targetpath = strPathMS10
                 shortcut3.WorkingDirectory = strProgramPathMS10
                 shortcut3.Description = "NORVERIO GEOPAK Road 2 Training"
@@ -321,7 +321,7 @@ Partial Public Class frmTraining
                 If My.Computer.FileSystem.FileExists("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 4)\Bentley GEOPAK Civil Engineering Suite.lnk") Then
                     My.Computer.FileSystem.CopyFile("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 4)\Bentley GEOPAK Civil Engineering Suite.lnk", txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS4.lnk")
                 End If
-                Dim shortcut4 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS4.lnk")
+                Dim shortcut4 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS4.lnk")
                 shortcut4.targetpath = strPathMS10
                 shortcut4.WorkingDirectory = strProgramPathMS10
                 shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
@@ -332,12 +332,12 @@ Partial Public Class frmTraining
                 If My.Computer.FileSystem.FileExists("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 10)\Bentley GEOPAK Civil Engineering Suite.lnk") Then
                     My.Computer.FileSystem.CopyFile("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\Bentley\Bentley GEOPAK Suite V8i (SELECTseries 10)\Bentley GEOPAK Civil Engineering Suite.lnk", txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS10.lnk")
                 End If
-                Dim shortcut4 = ReturnValue.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS10.lnk")
-                shortcut4.targetpath = strPathMS10
-                shortcut4.WorkingDirectory = strProgramPathMS10
-                shortcut4.Description = "NORVERIO GEOPAK Road 2 Training"
-                shortcut4.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
-                shortcut4.save()
+                Dim shortcut10 = WshShell.CreateShortcut(txtLocation.Text + "\GEOPAK_Road2\ODOTcadd GEOPAK SS10.lnk")
+                shortcut10.targetpath = strPathMS10
+                shortcut10.WorkingDirectory = strProgramPathMS10
+                shortcut10.Description = "NORVERIO GEOPAK Road 2 Training"
+                shortcut10.Arguments = "-wsLoad_GEOPAK_SS10=1 -wc""" + txtLocation.Text + "\GEOPAK_Road2\workspace\GEOPAK_Road2.cfg"" -wsODOTcadd=1"
+                shortcut10.save()
             End If
         End If
 
