@@ -209,14 +209,14 @@ Partial Public Class frmTraining
             Else
                 ' This is a second prompt after the first one fails; its result is ignored and the
                 ' document is not opened here.
-                Response = getODOTcadd()
+                getODOTcadd()
             End If
         End If
     End Sub
 
     'BUTTON EVENT FOR INSTALLING TRAINING FILES
     Private Sub btnInstall_Click_1(sender As Object, e As EventArgs) Handles btnInstall.Click
-        Dim frmua As cUAMeasure = New cUAMeasure
+        Dim objMeasure As cUAMeasure = New cUAMeasure
 
         ' Wait is True, so each taskkill finishes before the next step and the design programs are
         ' closed before any training files are written. A program that is not running only makes
@@ -231,7 +231,7 @@ Partial Public Class frmTraining
 
             ' Usage is registered only with consent, and before the install runs.
             If GAnalyticsCheck() = True Then
-                frmua = registerUA("ConfigureTraining.InstallORSurvey")
+                objMeasure = registerUA("ConfigureTraining.InstallORSurvey")
             End If
 
             installOpenRoadsSurvey()
@@ -239,7 +239,7 @@ Partial Public Class frmTraining
         ElseIf cmbClass.Text Like "OpenRoads Design" Then
 
             If GAnalyticsCheck() = True Then
-                frmua = registerUA("ConfigureTraining.InstallORDesign")
+                objMeasure = registerUA("ConfigureTraining.InstallORDesign")
             End If
 
             installOpenRoadsDesign()
@@ -247,7 +247,7 @@ Partial Public Class frmTraining
         ElseIf cmbClass.Text Like "ODOTcadd Standards Training" Then
 
             If GAnalyticsCheck() = True Then
-                frmua = registerUA("ConfigureTraining.InstallODOTcaddStandards")
+                objMeasure = registerUA("ConfigureTraining.InstallODOTcaddStandards")
             End If
 
             installCADDStdsTraining()
@@ -255,7 +255,7 @@ Partial Public Class frmTraining
         ElseIf cmbClass.Text Like "OpenRoads ConceptStation Training" Then
 
             If GAnalyticsCheck() = True Then
-                frmua = registerUA("ConfigureTraining.InstallODOTcaddStandards")
+                objMeasure = registerUA("ConfigureTraining.InstallODOTcaddStandards")
             End If
 
             installConceptStationTraining()
@@ -263,7 +263,7 @@ Partial Public Class frmTraining
         ElseIf cmbClass.Text Like "Bentley MicroStation Training" Then
 
             If GAnalyticsCheck() = True Then
-                frmua = registerUA("ConfigureTraining.InstallBentleyMicroStation")
+                objMeasure = registerUA("ConfigureTraining.InstallBentleyMicroStation")
             End If
 
             installBentleyMicroStationTraining()
@@ -271,7 +271,7 @@ Partial Public Class frmTraining
         ElseIf cmbClass.Text Like "GEOPAK Road 1" Then
 
             If GAnalyticsCheck() = True Then
-                frmua = registerUA("ConfigureTraining.InstallGEOPAKROAD1")
+                objMeasure = registerUA("ConfigureTraining.InstallGEOPAKROAD1")
             End If
 
             installGEOPAKRoad1Training()
@@ -279,22 +279,22 @@ Partial Public Class frmTraining
         ElseIf cmbClass.Text Like "GEOPAK Road 2" Then
 
             If GAnalyticsCheck() = True Then
-                frmua = registerUA("ConfigureTraining.InstallGEOPAKROAD2")
+                objMeasure = registerUA("ConfigureTraining.InstallGEOPAKROAD2")
             End If
 
             installGEOPAKRoad2Training()
 
         End If
 
-        ' frmua starts as a new, unregistered instance, so postAppKill and tearDown still run when
-        ' consent was refused or no class matched. Only a Nothing returned by registerUA skips
+        ' objMeasure starts as a new, unregistered instance, so postAppKill and tearDown still run
+        ' when consent was refused or no class matched. Only a Nothing returned by registerUA skips
         ' them.
-        If frmua Is Nothing Then
+        If objMeasure Is Nothing Then
             Exit Sub
         Else
-            frmua.postAppKill()
-            frmua.tearDown()
-            frmua = Nothing
+            objMeasure.postAppKill()
+            objMeasure.tearDown()
+            objMeasure = Nothing
         End If
     End Sub
 
@@ -322,7 +322,7 @@ Partial Public Class frmTraining
     End Sub
 
     Private Sub btnGetODOTcadd_Click(sender As Object, e As EventArgs) Handles btnGetODOTcadd.Click
-        Dim Response = getODOTcadd()
+        getODOTcadd()
     End Sub
 
     Private Sub txtODOTcadd_TextChanged(sender As Object, e As EventArgs) Handles txtODOTcadd.TextChanged
