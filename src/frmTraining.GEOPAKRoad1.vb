@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Partial Public Class frmTraining
     Inherits System.Windows.Forms.Form
 
-#Region "Form Events 7"
+#Region "Form Events"
 
 #Region "Methods used for multiple form events"
 
