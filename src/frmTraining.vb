@@ -5,8 +5,8 @@ Imports Microsoft.Win32
 Partial Public Class frmTraining
     Inherits System.Windows.Forms.Form
 
-    ' The products that Form1_Load finds installed, and the icon (strPath*), workspace (strWSPath*)
-    ' and program (strProgramPath*) paths read for them from the registry.
+    ' The products that frmTraining_Load finds installed, and the icon (strPath*), workspace
+    ' (strWSPath*) and program (strProgramPath*) paths read for them from the registry.
     Friend binMicroStationSS3, binMicroStationSS4, binMicroStationSS10 As Boolean
     Friend binGEOPAKSS2, binGEOPAKSS3, binGEOPAKSS4, binGEOPAKSS10 As Boolean
     Friend binPowerGEOPAKSS2, binPowerGEOPAKSS3, binPowerGEOPAKSS4, binPowerGEOPAKSS10 As Boolean
@@ -16,7 +16,7 @@ Partial Public Class frmTraining
     Friend strProgramPathPG2, strProgramPathPG3, strProgramPathPG4, strProgramPathPG10 As String
     Friend strProgramPathGK2, strProgramPathGK3, strProgramPathGK4, strProgramPathGK10 As String
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmTraining_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim arrSubKeys As Object()
         Dim arrGEOPAKSubKeys As Object()
         Dim strVersion As String
